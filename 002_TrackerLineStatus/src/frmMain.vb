@@ -29,6 +29,8 @@ Public Class frmMain
     Private lblField(-1) As Label
     Private lblJob(-1) As Label
     Private lblStatus(-1) As Label
+    ' The number of elements the last update tick filled; the rest are hidden.
+    Private intElementsUsed As Integer = 0
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim strResult As String = ""
@@ -509,7 +511,8 @@ Public Class frmMain
             Next
 
             ' hide any unneeded elements
-            For j As Integer = i + 1 To Elements.Count - 1
+            intElementsUsed = i
+            For j As Integer = i To Elements.Count - 1
                 ' Panels are never removed; unused ones are hidden and kept for reuse.
                 Elements(j).Visible = False
             Next
@@ -735,7 +738,7 @@ Public Class frmMain
         Dim intTop As Integer = 0
 
         Try
-            For j As Integer = 0 To Elements.Count() - 1
+            For j As Integer = 0 To intElementsUsed - 1
                 With Elements(j)
                     If Me.WindowState = FormWindowState.Maximized Then
                         ' The view mode is carried only in btnView.Text. While it contains
