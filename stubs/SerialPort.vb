@@ -129,9 +129,6 @@ Namespace Global.System.IO.Ports
             Writer = Nothing
             Reader = Nothing
             If File.Exists(LockFile) Then File.Delete(LockFile)
-            SyncLock Received
-                Received.Clear()
-            End SyncLock
         End Sub
 
         Public ReadOnly Property BytesToRead As Integer

@@ -23,7 +23,8 @@ Module modCommon
             For Each Folder As DirectoryInfo In New DirectoryInfo(strDirectory).GetDirectories()
                 strResult &= Folder.Name & Chr(9)
             Next
-            Return True
+            ' Sorted by name, as Windows lists them.
+            Return SortFiles(MODULENAME & ".GetDirectories called from " & strCalledFrom, strResult, False, strResult)
         Catch ex As Exception
             strError = MODULENAME & ".GetDirectories called from " & strCalledFrom & ": " & ex.Message & vbCrLf & strError
             Return False
