@@ -2,9 +2,6 @@
 ' SerialPort cannot run Comtest here (no ReceivedBytesThreshold, no DataReceived, no pseudo-
 ' terminal), so this one works on a terminal device file, such as one end of a socat pair; the
 ' Tracker unit is played at the other end. Only the members that Comtest uses are here.
-Option Strict On
-Option Explicit On
-
 Imports System.IO
 Imports System.Text
 Imports System.Threading
