@@ -71,8 +71,7 @@ Namespace Global.System.IO.Ports
                     End Try
                 End If
             End If
-            If Not File.Exists(strPortName) Then Throw New IOException("The port '" & strPortName & "' does not exist.")
-
+            ' A missing path throws FileNotFoundException, an IOException, as a missing port does.
             Reader = New FileStream(strPortName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
             Writer = New FileStream(strPortName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
             File.WriteAllText(LockFile, Process.GetCurrentProcess().Id.ToString())
@@ -97,7 +96,7 @@ Namespace Global.System.IO.Ports
                     intCount = ReadStream.Read(bytBuffer, 0, bytBuffer.Length)
                     If intCount <= 0 Then Exit Do
                     SyncLock Owners
-                        If Not Owners.TryGetValue(strPath, Owner) Then Owner = Nothing
+                        Owners.TryGetValue(strPath, Owner)
                     End SyncLock
                     If Owner IsNot Nothing Then Owner.Receive(bytBuffer, intCount)
                 Loop

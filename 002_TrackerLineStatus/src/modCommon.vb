@@ -89,16 +89,18 @@ Module modCommon
         Dim strFiles As String = ""
         Dim strContents As String = ""
         Dim strLines() As String
+        Dim strSharedFiles As String
 
         Try
             strResult = ""
             For Each strUnit As String In strUnits.Split(Chr(9))
-                If strUnit <> "" AndAlso Directory.Exists(strDirectory & strUnit & "\Shared Files\") Then
+                strSharedFiles = strDirectory & strUnit & "\Shared Files\"
+                If strUnit <> "" AndAlso Directory.Exists(strSharedFiles) Then
                     ' The newest Processor file of the unit counts.
-                    If Not GetFilesWithSearch(MODULENAME & "." & strFunction, strDirectory & strUnit & "\Shared Files\", "Processor *", strFiles) Then Return False
+                    If Not GetFilesWithSearch(MODULENAME & "." & strFunction, strSharedFiles, "Processor *", strFiles) Then Return False
                     SortFiles(MODULENAME & "." & strFunction, strFiles, True, strFiles)
                     If strFiles <> "" Then
-                        If Not ReadFile(MODULENAME & "." & strFunction, strDirectory & strUnit & "\Shared Files\" & strFiles.Split(Chr(9))(0), strContents) Then Return False
+                        If Not ReadFile(MODULENAME & "." & strFunction, strSharedFiles & strFiles.Split(Chr(9))(0), strContents) Then Return False
                         strLines = strContents.Split(New String() {vbCrLf}, StringSplitOptions.None)
                         If strLines.Length > intLine AndAlso strLines(intLine) <> "" Then strResult &= strLines(intLine).TrimEnd(Chr(9)) & Chr(9)
                     End If
