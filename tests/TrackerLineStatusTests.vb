@@ -6,10 +6,15 @@ Public Class TrackerLineStatusTests
     Private Const WIDGET As String = "JOB 1001\WIDGET" & vbTab & "Line = L01" & vbTab & "COLOR_RED" & vbTab & "Qty = 5" & vbTab & "Operator = Ann" & vbTab
     Private Const GADGET As String = "JOB 1002\GADGET" & vbTab & "Line = L01" & vbTab & "COLOR_YELLOW" & vbTab & "Qty = 2" & vbTab & "Operator = Bob" & vbTab
     Private Const BRACKET As String = "JOB 1003\BRACKET" & vbTab & "Line = L02" & vbTab & "COLOR_GREEN" & vbTab & "Qty = 7" & vbTab & "Operator = Cy" & vbTab
+    Private Const SPROCKET As String = "JOB 1004\SPROCKET" & vbTab & "Line = L01" & vbTab & "Operator = Eve" & vbTab
 
     ' A root folder with two units: UNIT1 has fields and Processor files, UNIT2 fields only.
     Private ReadOnly strRoot As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()) & "/"
     Private ReadOnly Board As frmMain
+    ' The lines, names and common names that WriteProcessorFile puts above the jobs.
+    Private ReadOnly strHeader() As String = {"L01" & vbTab & "L02" & vbTab & "L03", "",
+                                             "L01 Saw" & vbTab & "L02 Mixer" & vbTab & "L03 Press" & vbTab, "",
+                                             "L01 = Saw Station" & vbTab & "L02 = Big Mixer" & vbTab & "L03 = Press Line" & vbTab, "", "*****"}
 
     Public Sub New()
         Directory.CreateDirectory(strRoot & "UNIT1/Shared Files")
@@ -38,9 +43,6 @@ Public Class TrackerLineStatusTests
     End Sub
 
     Private Sub WriteProcessorFile(ByVal strStamp As String, ByVal ParamArray strJobs() As String)
-        Dim strHeader() As String = {"L01" & vbTab & "L02" & vbTab & "L03", "",
-                                     "L01 Saw" & vbTab & "L02 Mixer" & vbTab & "L03 Press" & vbTab, "",
-                                     "L01 = Saw Station" & vbTab & "L02 = Big Mixer" & vbTab & "L03 = Press Line" & vbTab, "", "*****"}
         File.WriteAllText(strRoot & "UNIT1/Shared Files/Processor UNIT1 " & strStamp & ".txt", Join(strHeader.Concat(strJobs).ToArray(), vbCrLf) & vbCrLf)
     End Sub
 
@@ -77,12 +79,34 @@ Public Class TrackerLineStatusTests
     End Sub
 
     <Fact>
+    Public Sub ALineWithoutACommonNameAndAJobWithoutAColourTakeNoneFromTheOneBefore()
+        strHeader(4) = "L01 = Saw Station" & vbTab & "L03 = Press Line" & vbTab
+        WriteProcessorFile("2026-12-15 08.00", WIDGET, SPROCKET, BRACKET)
+        UpdateTick()
+        Assert.Equal(Color.DarkGray, Labels("lblJob")(1).BackColor)
+        Assert.Equal("L02 Mixer", Labels("lblTrackerLine")(2).Text)
+    End Sub
+
+    <Fact>
+    Public Sub TheBoardEmptiesWhenNoProcessorFileIsLeft()
+        UpdateTick()
+        Directory.Delete(strRoot & "UNIT1/Shared Files", True)
+        UpdateTick()
+        Assert.Empty(JobsShown())
+        Assert.Equal("", modCommon.strError)
+    End Sub
+
+    <Fact>
     Public Sub AChosenFieldShowsItsValue()
         Board.cmbField.SelectedItem = "Qty "
         UpdateTick()
         Assert.Equal("Qty = 5", Labels("lblField")(0).Text)
         Assert.True(Labels("lblField")(2).Visible)
         Assert.False(Labels("lblField")(3).Visible)
+
+        WriteProcessorFile("2026-12-15 08.00", WIDGET, SPROCKET)
+        UpdateTick()
+        Assert.False(Labels("lblField")(1).Visible)
     End Sub
 
     <Fact>
@@ -118,6 +142,7 @@ Public Class TrackerLineStatusTests
 
     <Fact>
     Public Sub AutoScrollMovesAPageEachTickAndWrapsToTheFirstColumn()
+        UpdateTick()
         Board.cmbAutoScroll.SelectedIndex = 2
         Assert.Equal(10000, Board.tmrAutoScroll.Interval)
         Assert.True(Board.tmrAutoScroll.Enabled)
@@ -127,10 +152,23 @@ Public Class TrackerLineStatusTests
         Invoke(Board, "tmrAutoScroll_Tick", Board, EventArgs.Empty)
         Invoke(Board, "tmrAutoScroll_Tick", Board, EventArgs.Empty)
         Assert.Equal(2, Board.HScrollBar.Value)
-        Assert.Equal(-854, Board.pnlElements.Left)
+        Assert.Equal(-2 * (Elements()(0).Width + 2), Board.pnlElements.Left)
 
         Invoke(Board, "tmrAutoScroll_Tick", Board, EventArgs.Empty)
         Assert.Equal(0, Board.HScrollBar.Value)
+        Assert.Equal(0, Board.pnlElements.Left)
+    End Sub
+
+    <Fact>
+    Public Sub AScrollWithOneElementOrNoneKeepsTheBoardInPlace()
+        Dim Scroll As New ScrollEventArgs(ScrollEventType.SmallIncrement, 0)
+        Invoke(Board, "HScrollBar_Scroll", Board.HScrollBar, Scroll)
+
+        strHeader(0) = "L03"
+        WriteProcessorFile("2026-12-15 08.00", WIDGET)
+        UpdateTick()
+        Assert.Single(Elements())
+        Invoke(Board, "HScrollBar_Scroll", Board.HScrollBar, Scroll)
         Assert.Equal(0, Board.pnlElements.Left)
     End Sub
 
@@ -150,6 +188,10 @@ Public Class TrackerLineStatusTests
         Invoke(Board, "frmMain_KeyDown", Board, New KeyEventArgs(Keys.Right))
         Assert.Equal(New Size(435, 70), Elements()(0).Size)
         Assert.Equal(18, Labels("lblStatus")(0).Font.Size)
+
+        WriteProcessorFile("2026-12-15 08.00", WIDGET, BRACKET)
+        UpdateTick()
+        Assert.False(Elements()(3).Visible)
 
         Board.btnView.PerformClick()
         Assert.Equal("Switch to scoreboard view", Board.btnView.Text)

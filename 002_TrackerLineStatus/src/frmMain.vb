@@ -306,6 +306,7 @@ Public Class frmMain
                 Next
             End If
 
+            ReDim strDataFiles(-1)
             If strAllProcessorFiles <> "" Then
                 SortFiles("frmMain.tmrUpdate_Tick", strAllProcessorFiles, True, strAllProcessorFiles)
                 strDataFiles = strAllProcessorFiles.Split(Chr(9))
@@ -358,6 +359,7 @@ Public Class frmMain
                     strJobText = ""
                     strColor = ""
                     strField = ""
+                    strCommonName = ""
 
                     intIndex = InStr(strAllLinesAndNames, strLine)
                     If intIndex = 0 Then
@@ -417,9 +419,11 @@ Public Class frmMain
                             strJobText = strJob.Substring(0, InStr(strJob, Chr(9)))
                             strJobText = strJobText.Replace("\", vbLf & "  ")
 
+                            strColor = ""
                             intIndex = InStr(strJob, "COLOR_")
                             If intIndex <> 0 Then strColor = strJob.Substring(intIndex - 1, InStr(intIndex, strJob, Chr(9)) - intIndex)
 
+                            strField = ""
                             If cmbField.Text <> "" Then
                                 ' Field names from Fields.txt always end with a space (see Load),
                                 ' so "Qty " matches "Qty = 5" but not "QtyMax". A value ending in
@@ -825,7 +829,7 @@ Public Class frmMain
     Private Sub HScrollBar_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles HScrollBar.Scroll
         ' One scroll step is one column: the element width plus the 2-pixel gap used in
         ' RepositionTheElements.
-        pnlElements.Left = (0 - Me.HScrollBar.Value) * (Elements(1).Width + 2)
+        If Elements.Count > 0 Then pnlElements.Left = (0 - Me.HScrollBar.Value) * (Elements(0).Width + 2)
     End Sub
 
     Private Sub cmbAutoScroll_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbAutoScroll.SelectedValueChanged
@@ -858,8 +862,8 @@ Public Class frmMain
                 Else
                     .Value = .Value + .LargeChange
                 End If
-                ' 427 is the default element width of 425 plus the 2-pixel column gap.
-                Me.pnlElements.Left = (0 - Me.HScrollBar.Value) * 427
+                ' One column is the element width plus the 2-pixel column gap, as in HScrollBar_Scroll.
+                If Elements.Count > 0 Then Me.pnlElements.Left = (0 - Me.HScrollBar.Value) * (Elements(0).Width + 2)
             End With
         Catch ex As Exception
             strError = "frmMain.tmrAutoScroll_Tick: " & ex.Message & vbCrLf & strError
@@ -894,13 +898,13 @@ Public Class frmMain
 
             ' do we pass this because the strKey is blank or because the key is in the field text?
             SearchKeyCompare = IIf((strKey = "" Or _
-                                    lblTrackerLine(intElement).Text.Substring(0, InStr(lblTrackerLine(intElement).Text, vbLf)).ToUpper.Contains(strKey) Or _
+                                    Split(lblTrackerLine(intElement).Text, vbLf)(0).ToUpper.Contains(strKey) Or _
                                     lblJob(intElement).Text.ToUpper.Contains(strKey)), True, False)
 
             If SearchKeyCompare And strColor <> "" Then
                 ' Only these colour words are recognised. Any other text after "=" filters out
                 ' every element.
-                SearchKeyCompare = IIf((strColor = "=GREY" And lblJob(intElement).BackColor = Color.LightGray) Or _
+                SearchKeyCompare = IIf((strColor = "=GREY" And lblJob(intElement).BackColor = Color.DarkGray) Or _
                                        (strColor = "=RED" And lblJob(intElement).BackColor = Color.Red) Or _
                                        (strColor = "=YELLOW" And lblJob(intElement).BackColor = Color.Yellow) Or _
                                        (strColor = "=CYAN" And lblJob(intElement).BackColor = Color.Cyan) Or _
