@@ -198,7 +198,7 @@ Public Class clsComPort
                                 If (bytData And &H20S) Then .intLine += 16
                                 If (bytData And &H40S) Then .intLine += 32
                                 If (bytData And &H80S) Then .intLine += 64
-                                .bolState = CBool(IIf((bytData And &H1S) = 0, False, True))
+                                .bolState = CBool(bytData And &H1S)
 
                             ElseIf bolDataMode Then
                                 .intLine = bytData And &H3F         'Data bits for line

@@ -487,7 +487,7 @@ Public Class frmMain
                             End If
 
                             Me.lblField(i).Text = strField
-                            Me.lblField(i).Visible = IIf(strField <> "", True, False)
+                            Me.lblField(i).Visible = (strField <> "")
 
                             If strLineAndName = strLine Then
                                 Me.lblStatus(i).Text = strLine
@@ -664,7 +664,7 @@ Public Class frmMain
             End If
 
             ' The detail panel opens only for elements that have job text.
-            Me.pnlJobDetails.Visible = IIf(lblJob(intElementDisplayed).Text = "", False, True)
+            Me.pnlJobDetails.Visible = (lblJob(intElementDisplayed).Text <> "")
         Catch ex As Exception
             strError = "frmMain.lblJob_Click: " & ex.Message & vbCrLf & strError
         End Try
@@ -770,7 +770,7 @@ Public Class frmMain
                             Elements(j).Width = intNormalWidth
                             Elements(j).Height = Me.lblJob(j).Bottom
 
-                            Elements(j).Visible = IIf(SearchKeyCompare("frmMain.RepositionTheElements", j) = False, False, True)
+                            Elements(j).Visible = SearchKeyCompare("frmMain.RepositionTheElements", j)
                         End If
                     Else
                         Me.lblStatus(j).Visible = False
@@ -778,7 +778,7 @@ Public Class frmMain
                         Elements(j).Width = Me.lblTrackerLine(j).Width
                         Elements(j).Height = Me.lblJob(j).Bottom
 
-                        Elements(j).Visible = IIf(SearchKeyCompare("frmMain.RepositionTheElements", j) = False, False, True)
+                        Elements(j).Visible = SearchKeyCompare("frmMain.RepositionTheElements", j)
                     End If
 
                     If Elements(j).Visible Then
@@ -897,20 +897,20 @@ Public Class frmMain
             '     containing nothing but a color designation
 
             ' do we pass this because the strKey is blank or because the key is in the field text?
-            SearchKeyCompare = IIf((strKey = "" Or _
-                                    Split(lblTrackerLine(intElement).Text, vbLf)(0).ToUpper.Contains(strKey) Or _
-                                    lblJob(intElement).Text.ToUpper.Contains(strKey)), True, False)
+            SearchKeyCompare = (strKey = "" Or _
+                                Split(lblTrackerLine(intElement).Text, vbLf)(0).ToUpper.Contains(strKey) Or _
+                                lblJob(intElement).Text.ToUpper.Contains(strKey))
 
             If SearchKeyCompare And strColor <> "" Then
                 ' Only these colour words are recognised. Any other text after "=" filters out
                 ' every element.
-                SearchKeyCompare = IIf((strColor = "=GREY" And lblJob(intElement).BackColor = Color.DarkGray) Or _
-                                       (strColor = "=RED" And lblJob(intElement).BackColor = Color.Red) Or _
-                                       (strColor = "=YELLOW" And lblJob(intElement).BackColor = Color.Yellow) Or _
-                                       (strColor = "=CYAN" And lblJob(intElement).BackColor = Color.Cyan) Or _
-                                       (strColor = "=MAGENTA" And lblJob(intElement).BackColor = Color.Magenta) Or _
-                                       (strColor = "=BLUE" And lblJob(intElement).BackColor = Color.Blue) Or _
-                                       (strColor = "=GREEN" And lblJob(intElement).BackColor = Color.Green), True, False)
+                SearchKeyCompare = ((strColor = "=GREY" And lblJob(intElement).BackColor = Color.DarkGray) Or _
+                                    (strColor = "=RED" And lblJob(intElement).BackColor = Color.Red) Or _
+                                    (strColor = "=YELLOW" And lblJob(intElement).BackColor = Color.Yellow) Or _
+                                    (strColor = "=CYAN" And lblJob(intElement).BackColor = Color.Cyan) Or _
+                                    (strColor = "=MAGENTA" And lblJob(intElement).BackColor = Color.Magenta) Or _
+                                    (strColor = "=BLUE" And lblJob(intElement).BackColor = Color.Blue) Or _
+                                    (strColor = "=GREEN" And lblJob(intElement).BackColor = Color.Green))
             End If
         Catch ex As Exception
             strError = "frmMain.SearchKeyCompare called from " & strCalledFrom & ": " & vbCrLf & ex.Message & vbCrLf & strError
@@ -981,7 +981,7 @@ Public Class frmMain
                 End If
                 ' Height stays between 20 and 80 in steps of 10, so these cases cover every value
                 ' it can take.
-                Select Case CInt(intScoreboardHeight)
+                Select Case intScoreboardHeight
                     Case 80
                         intScoreboardFontSize = 20
                     Case 70
