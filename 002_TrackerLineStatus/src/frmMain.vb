@@ -1,7 +1,5 @@
 Imports System.IO
 
-Imports System.Math
-Imports System.Exception
 Imports System.Windows.Forms
 Imports System.Drawing
 
@@ -38,7 +36,6 @@ Public Class frmMain
         Dim strFields As String = ""
         Dim strLine As String = ""
         Dim strLines() As String = Nothing
-        Dim strField As String
 
         Try
             Me.Width = 460                  ' this width is approximately for a laptop
@@ -272,7 +269,6 @@ Public Class frmMain
         Dim strAllProcessorFiles As String = ""
         Dim strFileContents As String = ""
         Dim strLineArray() As String
-        Dim strJobArray() As String
         Dim strLine As String = ""
         Dim strJob As String = ""
         Dim strJobText As String = ""
