@@ -259,7 +259,7 @@ Public Class frmMain
     End Sub
 
     Private Sub tmrUpdate_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrUpdate.Tick
-        Dim intElement As Integer
+        Dim intPosition As Integer
         Dim intNextLine As Integer
         Dim intIndex As Integer
         Dim strDirectory As String = ""
@@ -397,17 +397,17 @@ Public Class frmMain
                         i += 1
                     Else
                         ' update one or more job elements on the screen
-                        intElement = 1
+                        intPosition = 1
                         Do While True
                             ' Each match of the line name is expanded to the whole message line:
                             ' back to the CR before it, then forward to the next CR.
-                            intElement = InStr(intElement, strMessages, strLine)
-                            If intElement = 0 Then Exit Do
+                            intPosition = InStr(intPosition, strMessages, strLine)
+                            If intPosition = 0 Then Exit Do
 
-                            intElement = InStrRev(strMessages, vbCr, intElement)
+                            intPosition = InStrRev(strMessages, vbCr, intPosition)
 
-                            intNextLine = InStr(intElement + 1, strMessages, vbCr)
-                            strJob = strMessages.Substring(intElement + 1, intNextLine - (intElement + 1))
+                            intNextLine = InStr(intPosition + 1, strMessages, vbCr)
+                            strJob = strMessages.Substring(intPosition + 1, intNextLine - (intPosition + 1))
 
                             ' The job text is the first tab-separated field of the message. A
                             ' backslash in it becomes a line break plus indent, so the label shows
@@ -437,7 +437,7 @@ Public Class frmMain
                             ' The search resumes after this message line, so each message line
                             ' becomes at most one element, even if the line name appears in it
                             ' twice.
-                            intElement = intNextLine
+                            intPosition = intNextLine
                             If i = Elements.Count Then CreateElement()
 
                             Me.lblTrackerLine(i).Text = strLineAndName & strCommonName
