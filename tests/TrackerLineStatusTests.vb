@@ -10,7 +10,7 @@ Public Class TrackerLineStatusTests
 
     ' A root folder with two units: UNIT1 has fields and Processor files, UNIT2 fields only.
     Private ReadOnly strRoot As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()) & "/"
-    Private ReadOnly Board As frmMain
+    Private Board As frmMain
     ' The lines, names and common names that WriteProcessorFile puts above the jobs.
     Private ReadOnly strHeader() As String = {"L01" & vbTab & "L02" & vbTab & "L03", "",
                                              "L01 Saw" & vbTab & "L02 Mixer" & vbTab & "L03 Press" & vbTab, "",
@@ -25,7 +25,11 @@ Public Class TrackerLineStatusTests
         WriteProcessorFile("2026-12-15 08.00", WIDGET, GADGET, BRACKET)
         modCommon.strCurrentDirectory = strRoot
         modCommon.strError = ""
+        OpenBoard()
+    End Sub
 
+    ' Load may already run the first update when a millisecond passes; the timers stop after it.
+    Private Sub OpenBoard()
         Board = New frmMain()
         Board.Show()
         StopTimers()
@@ -161,9 +165,15 @@ Public Class TrackerLineStatusTests
 
     <Fact>
     Public Sub AScrollWithOneElementOrNoneKeepsTheBoardInPlace()
+        ' A board opened with no Processor file has no element, whether or not Load ran the update.
+        Board.Dispose()
+        Directory.Delete(strRoot & "UNIT1/Shared Files", True)
+        OpenBoard()
+        Assert.Empty(Elements())
         Dim Scroll As New ScrollEventArgs(ScrollEventType.SmallIncrement, 0)
         Invoke(Board, "HScrollBar_Scroll", Board.HScrollBar, Scroll)
 
+        Directory.CreateDirectory(strRoot & "UNIT1/Shared Files")
         strHeader(0) = "L03"
         WriteProcessorFile("2026-12-15 08.00", WIDGET)
         UpdateTick()
